@@ -750,7 +750,7 @@ Public Class RptMT2351_Out
                         End If
 
                         '自由指定
-                        If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 10 Then
+                        If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 11 Then
                             intJ = intJ + 1
                             r = dtbTitle.NewRow
 
