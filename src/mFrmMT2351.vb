@@ -257,6 +257,7 @@ Public Class mFrmMT2351
         'XML定義ファイル読込
         '=========================================================================================
         Call subXml_画面定義_Read()
+        If Me.IsDisposed Then Exit Sub    '読込エラーで終了済み
 
         '======================================================
         'システムクラスMDC残応当てる処
@@ -294,6 +295,7 @@ Public Class mFrmMT2351
     ''' header title data and the connections.
     ''' </summary>
     Private Sub FrmMT2351_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+        If Me.IsDisposed Then Exit Sub    'Load で終了済み(Mono は Shown を起こす)
         With gFrmプリント範囲
             ' Handlers are attached before ShowDialog so every dialog event reaches this form;
             ' they are not removed here.
@@ -456,6 +458,7 @@ Public Class mFrmMT2351
             ' attached above. Closing this form afterwards ends Application.Run.
             .ShowDialog()
 
+            Me.Enabled = True   'Mono closes no disabled form
             Me.Close()
 
         End With
@@ -528,6 +531,7 @@ Public Class mFrmMT2351
 
                 '終了処理
                 stmReader.Close()
+                Me.Enabled = True   'Mono closes no disabled form
                 Me.Close()
             End Try
         Else
