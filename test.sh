@@ -11,7 +11,7 @@ if [ -n "$need" ]; then
 fi
 if ! lpstat -p PDF >/dev/null 2>&1; then
   pgrep -x cupsd >/dev/null || cupsd
-  sleep 1
+  for i in 1 2 3 4 5 6 7 8 9 10; do lpstat -r >/dev/null 2>&1 && break; sleep 1; done
   lpadmin -p PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd && lpoptions -d PDF >/dev/null
 fi
 dotnet build tests/MT2351.Tests.vbproj -nologo -v quiet
