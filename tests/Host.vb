@@ -16,11 +16,11 @@ Public Module Host
     Public ReadOnly AppPath As String = AppDomain.CurrentDomain.BaseDirectory
     Public ReadOnly DefFile As String = Path.Combine(AppPath, "INI", "MT2351_仕入先店舗別仕入一覧表.xml")
     Private ReadOnly IniFile As String = Path.Combine(AppPath, "INI", "MT2351_初期設定.xml")
-    Private ReadOnly IniText As String = File.ReadAllText(IniFile)
+    Private ReadOnly IniText As String = File.ReadAllText(Path.Combine(AppPath, "初期設定.xml"))
     Private ReadOnly mAnswers As New List(Of Tuple(Of Func(Of Form, Boolean), Action(Of Form)))
     Public Today8 As Integer = CInt(Format(Now, "yyyyMMdd"))
 
-    ''' <summary>A fresh database, the shipped settings changed by edit, no definition file.</summary>
+    ''' <summary>A fresh database, the shipped settings, no definition file.</summary>
     Public Sub Fresh(ByVal ParamArray sql() As String)
         File.WriteAllText(IniFile, IniText)
         If File.Exists(DefFile) Then File.Delete(DefFile)
@@ -125,6 +125,8 @@ Public Module Host
                     tmr.Start()
                     Application.Run(New mFrmMT2351)
                     tmr.Dispose()
+                    ' Forms left to the finalizer would lay out their disposed owner on its thread.
+                    DisposeOwned(dlg)
                 Catch ex As Exception
                     If err Is Nothing Then err = ex
                 End Try
@@ -136,6 +138,13 @@ Public Module Host
         mAnswers.Clear()
         If Not blnEnded Then Throw New TimeoutException("the program did not end", err)
         If err IsNot Nothing Then ExceptionDispatchInfo.Capture(err).Throw()
+    End Sub
+
+    Private Sub DisposeOwned(ByVal f As Form)
+        For Each o As Form In f.OwnedForms
+            DisposeOwned(o)
+        Next
+        f.Dispose()
     End Sub
 
     ''' <summary>Presses function key n on the range dialog (13 to 24 are Shift+F1 to F12).</summary>
