@@ -384,8 +384,11 @@ Public Class Frmプリント範囲
         If n < 1 OrElse n > 24 OrElse Not Fkey(n) Then Exit Sub
         If Not mblnChk_Cancel AndAlso TypeOf ActiveControl Is NnsTextBox.NnsTextBox AndAlso
            Not fnc項目Chk(CInt(ActiveControl.Tag)) Then mblnERR_On = True
+        Dim ctl As Control = ActiveControl
         RaiseEvent Frmプリント範囲_Out(n)
         If n = 13 Then sub担当者入力()
+        ' Under Mono the key focus does not come back by itself once a window the key opened closes.
+        If Visible AndAlso ctl IsNot Nothing Then ctl.Focus()
     End Sub
 
     '=========================================================================================
@@ -393,7 +396,6 @@ Public Class Frmプリント範囲
     '　処理説明：担当者番号を入力させ、glngIni担当者とヘッダーに反映する
     '=========================================================================================
     Private Sub sub担当者入力()
-        Dim ctl As Control = ActiveControl
         Using frm As New Form With {.Name = "Frm担当者入力", .Text = "担当者", .Font = Font,
                 .FormBorderStyle = FormBorderStyle.FixedDialog, .StartPosition = FormStartPosition.CenterParent,
                 .MaximizeBox = False, .MinimizeBox = False, .ClientSize = New Size(260, 90)}
@@ -414,8 +416,6 @@ Public Class Frmプリント範囲
                 CntHP.mcntHP_Disp()
             End If
         End Using
-        ' Under Mono the key focus does not come back by itself once the small form closes.
-        If ctl IsNot Nothing Then ctl.Focus()
     End Sub
 #End Region
 
