@@ -100,6 +100,9 @@ Public Module Host
                                 If a IsNot Nothing Then
                                     mAnswers.Remove(a)
                                     a.Item2.Invoke(f)
+                                ElseIf f.Visible AndAlso f.GetType().Name = "MessageBoxForm" Then
+                                    If err Is Nothing Then err = New Exception("unexpected message box")
+                                    f.AcceptButton.PerformClick()
                                 End If
                             Next
                         End Sub
