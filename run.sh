@@ -12,8 +12,8 @@ if [ ! -f "$out/MT2351.db" ]; then
   sqlite3 "$out/MT2351.db" < stubs/db/demo.sql
 fi
 if command -v lpadmin >/dev/null && ! lpstat -p PDF >/dev/null 2>&1; then
-  lpstat -r >/dev/null 2>&1 || cupsd
-  for i in 1 2 3 4 5 6 7 8 9 10; do lpstat -r >/dev/null 2>&1 && break; sleep 1; done
+  lpstat -r 2>/dev/null | grep -q "is running" || cupsd
+  for i in 1 2 3 4 5 6 7 8 9 10; do lpstat -r 2>/dev/null | grep -q "is running" && break; sleep 1; done
   lpadmin -p PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd && lpoptions -d PDF >/dev/null
 fi
 export MONO_IOMAP=all
