@@ -32,8 +32,8 @@ Partial Class mFrmRptPrint
         '
         'mFrmRptPrint
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
         Me.ClientSize = New System.Drawing.Size(1184, 861)
         Me.Controls.Add(Me.Viewer1)
         Me.MinimizeBox = False

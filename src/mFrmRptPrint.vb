@@ -75,8 +75,8 @@ Public Class mFrmRptPrint
             MsgBox(err.Message, MsgBoxStyle.Exclamation, gstrPGMID)
         End Try
 
-        '終了
-        Me.Close()
+        '終了（ShowDialog を終える）
+        Me.DialogResult = DialogResult.OK
 
     End Sub
 
