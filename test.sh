@@ -1,9 +1,9 @@
 #!/usr/bin/env bash
-# Installs what a clean machine lacks, builds everything and runs every test under Mono and Xvfb.
+# Installs what a clean machine lacks, builds everything and runs every test under Mono, Xvfb and openbox.
 set -e
 cd "$(dirname "$0")"
 need=""
-for p in mono-complete xvfb xauth sqlite3 fonts-ipafont-gothic cups printer-driver-cups-pdf; do
+for p in mono-complete xvfb xauth openbox wmctrl sqlite3 fonts-ipafont-gothic cups printer-driver-cups-pdf; do
   dpkg -s "$p" >/dev/null 2>&1 || need="$need $p"
 done
 if [ -n "$need" ]; then
@@ -18,7 +18,9 @@ dotnet build tests/MT2351.Tests.vbproj -nologo -v quiet
 cd tests/bin/Debug/net48
 export MONO_IOMAP=all
 set +e
-xvfb-run -a -s "-screen 0 1280x1024x24" mono xunit.console.exe MT2351.Tests.dll -noshadow -parallel none | tee /tmp/mt2351-tests.log
+# On a desktop: openbox manages the windows, as on a user's screen; the tests start once it answers.
+xvfb-run -a -s "-screen 0 1280x1024x24" sh -c 'openbox >/dev/null 2>&1 & for i in $(seq 50); do wmctrl -m >/dev/null 2>&1 && break; sleep 0.2; done
+  exec mono xunit.console.exe MT2351.Tests.dll -noshadow -parallel none' | tee /tmp/mt2351-tests.log
 rc=${PIPESTATUS[0]}
 sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' /tmp/mt2351-tests.log | tail -n 1 |
   while read t e f s; do echo "$((t - f - s)) passed, $((f + e)) failed, $s skipped"; done

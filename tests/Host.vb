@@ -53,7 +53,7 @@ Public Module Host
                              intDate, intTenpo, intSiire, decKosu, decDkei, decYosan)
     End Function
 
-    ''' <summary>The next window that fits is handed to answer (once).</summary>
+    ''' <summary>The next window that fits is handed to answer (once), when it is in front, as a user sees it.</summary>
     Public Sub Answer(ByVal fits As Func(Of Form, Boolean), ByVal answer As Action(Of Form))
         mAnswers.Add(Tuple.Create(fits, answer))
     End Sub
@@ -95,12 +95,12 @@ Public Module Host
                     Dim tmr As New System.Windows.Forms.Timer With {.Interval = 200}
                     AddHandler tmr.Tick,
                         Sub()
-                            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                Dim a = mAnswers.FirstOrDefault(Function(x) f.Visible AndAlso x.Item1(f))
+                            For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso (Form.ActiveForm Is Nothing OrElse Form.ActiveForm Is x)).ToList()
+                                Dim a = mAnswers.FirstOrDefault(Function(x) x.Item1(f))
                                 If a IsNot Nothing Then
                                     mAnswers.Remove(a)
                                     a.Item2.Invoke(f)
-                                ElseIf f.Visible AndAlso f.GetType().Name = "MessageBoxForm" Then
+                                ElseIf f.GetType().Name = "MessageBoxForm" Then
                                     If err Is Nothing Then err = New Exception("unexpected message box")
                                     f.AcceptButton.PerformClick()
                                 End If

@@ -150,7 +150,8 @@ Public Class Frm集計明細
         Catch ex As Exception
             mexcError = ex
         End Try
-        Me.Close()
+        ' Ends ShowDialog: under a window manager Close is dropped while another modal form is active.
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
