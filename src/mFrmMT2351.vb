@@ -342,7 +342,7 @@ Public Class mFrmMT2351
             .CntHP.mcntHP_NAME(6) = Format(gintIni端末, "####0")
             .CntHP.mcntHP_NAME(7) = "担当者:"
             .CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")
-            If Len(mXml画面定義.Xmlプリンター.Trim) > 0 Then
+            If Len(Trim(mXml画面定義.Xmlプリンター)) > 0 Then
                 .CntHP.mcntHP_NAME(11) = mXml画面定義.Xmlプリンター
             End If
             .CntHP.mcntHP_Disp()
@@ -457,6 +457,8 @@ Public Class mFrmMT2351
             ' ShowDialog blocks until the range dialog closes, and all work runs in the handlers
             ' attached above. Closing this form afterwards ends Application.Run.
             .ShowDialog()
+            ' F1 is not the only way to close the dialog: the staff number set with F13 is kept either way.
+            glngIni担当者 = .glngIni担当者
 
             Me.Enabled = True   'Mono closes no disabled form
             Me.Close()
@@ -509,8 +511,9 @@ Public Class mFrmMT2351
         If File.Exists(mstrXml画面定義_File) Then
             ' Reads with the same Shift_JIS encoding that subXML_NoFile uses to write the
             ' defaults.
-            Dim stmReader As New StreamReader(mstrXml画面定義_File, Shift_JIS)
+            Dim stmReader As StreamReader = Nothing
             Try
+                stmReader = New StreamReader(mstrXml画面定義_File, Shift_JIS)
 
                 '逆シリアル化し、XmlDataクラスにキャストする
                 mXml画面定義 = CType(serializer.Deserialize(stmReader), XmlData)
@@ -529,8 +532,8 @@ Public Class mFrmMT2351
                     End If
                 End With
 
-                '終了処理
-                stmReader.Close()
+                '終了処理（開けなかった場合は閉じるものがない）
+                If stmReader IsNot Nothing Then stmReader.Close()
                 Me.Enabled = True   'Mono closes no disabled form
                 Me.Close()
             End Try
@@ -1921,12 +1924,12 @@ Exit_Err:
 
                             gFrmプリント範囲.CntFP.Refresh()
 
-                            FrmPrint.ShowDialog()
+                            Dim dlgPrint As DialogResult = FrmPrint.ShowDialog()
                             FrmPrint = Nothing
-                            '終了メッセージの表示
-
+                            '終了メッセージの表示（印刷できなかった場合はメッセージを消す）
+                            gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
                             With gobjCommDB
-                                If .FncGET_MSG(25, 25) Then
+                                If dlgPrint = DialogResult.OK AndAlso .FncGET_MSG(25, 25) Then
                                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                                 End If
                             End With
@@ -1958,7 +1961,11 @@ Exit_Err:
                             If intPDF <> 0 Then
                             Else
                                 gintPrintType = 3
-                                FrmPrint.ShowDialog()
+                                If FrmPrint.ShowDialog() <> DialogResult.OK Then
+                                    '作成できなかった場合は終了メッセージを消す
+                                    .CntFP.mcntFPstrMsg = ""
+                                    .CntFP.cntsubFP_Disp(5)
+                                End If
                                 FrmPrint = Nothing
 
                             End If
@@ -2026,8 +2033,8 @@ chk_exit:
     Private Sub sub集計明細_共通項目作成()
 
         With gFrm集計明細
-            '店舗範囲指定
-            If gudt項目Data(1).mintFlag <> 0 Then
+            '店舗範囲指定（処理店舗の指定は店舗項目を使わない場合も有効）
+            If gudt項目Data(1).mintFlag <> 0 Or gintIni処理店舗 <> 99999 Then
                 If gintIni処理店舗 = 99999 Then
                     If gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11 Then
                         Call sub店舗_範囲_To_集計()
@@ -2036,8 +2043,13 @@ chk_exit:
                             .gPara基本(3).blnWhereFlag = False
                         Else
                             .gPara基本(3).blnWhereFlag = True
-                            .gPara基本(3).lngFrom = CLng(gFrmプリント範囲.txt店舗From.Text)
-                            .gPara基本(3).lngTo = CLng(gFrmプリント範囲.txt店舗To.Text)
+                            If gudt項目Data(1).mintToTxtFlag = 1 Then
+                                .gPara基本(3).lngFrom = CLng(gFrmプリント範囲.txt店舗From.Text)
+                                .gPara基本(3).lngTo = CLng(gFrmプリント範囲.txt店舗To.Text)
+                            Else
+                                .gPara基本(3).lngFrom = CLng(gFrmプリント範囲.txt店舗From.Text)
+                                .gPara基本(3).lngTo = CLng(gFrmプリント範囲.txt店舗From.Text)
+                            End If
                         End If
                     End If
 

@@ -5,7 +5,8 @@ Option Explicit On
 ''' Report window for F5, F6 and F7. Load builds the report from gdtbMain (the data is fetched
 ''' before this form opens); then gintPrintType decides: 1 shows the pages until the user closes
 ''' the window, 2 prints them on gstrPrinterNm (the default printer when blank), 3 writes them as
-''' PDF to the file the save dialog chose. 2 and 3 close the window by themselves.
+''' PDF to the file the save dialog chose. 2 and 3 close the window by themselves, with
+''' DialogResult OK, or Abort when the output failed.
 ''' </summary>
 Public Class mFrmRptPrint
     '=========================================================================================
@@ -73,6 +74,9 @@ Public Class mFrmRptPrint
 
         Catch err As Exception
             MsgBox(err.Message, MsgBoxStyle.Exclamation, gstrPGMID)
+            '出力できなかった（終了メッセージを出さない）
+            Me.DialogResult = DialogResult.Abort
+            Exit Sub
         End Try
 
         '終了（ShowDialog を終える）

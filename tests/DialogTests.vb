@@ -40,6 +40,7 @@ Public Class DialogTests
         Dim strXml As String = File.ReadAllText(DefFile, SJIS)
         strXml = strXml.Replace("Dummy,仕入先*:", "Dummy,取引先*:")
         strXml = strXml.Replace("部署                  ,000000001,0000000000000,0000000099999", "部署                  ,000000001,0000000000002,0000000000003")
+        strXml = strXml.Replace("<Xmlプリンター />", "")
         File.WriteAllText(DefFile, strXml, SJIS)
         RunProgram(Sub(dlg)
                        Assert.Equal({"2", "3"}, {dlg.txt店舗From.Text, dlg.txt店舗To.Text})
@@ -51,7 +52,14 @@ Public Class DialogTests
         Dim blnShown As Boolean = False
         AnswerMessage(seen)
         RunProgram(Sub(dlg) blnShown = True)
-        Assert.Equal({"XML画面定義ファイルを読込中にエラーが発生しました。プログラムを終了します。"}, seen)
+        ' A good file that another program holds open is unreadable too.
+        File.WriteAllText(DefFile, strXml, SJIS)
+        Using stmLock As New FileStream(DefFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            AnswerMessage(seen)
+            RunProgram(Sub(dlg) blnShown = True)
+        End Using
+        Assert.Equal({"XML画面定義ファイルを読込中にエラーが発生しました。プログラムを終了します。",
+                      "XML画面定義ファイルを読込中にエラーが発生しました。プログラムを終了します。"}, seen)
         Assert.False(blnShown)
     End Sub
 
@@ -70,6 +78,17 @@ Public Class DialogTests
                        gstrIniCSV_WRITE_PATHLast = "/tmp/last"
                    End Sub)
         Assert.Equal({"00042", "7", "/tmp/last"}, {SettingOf("Xml担当者"), SettingOf("Xml担当Level"), SettingOf("XmlCSV_WRITE_PATHLast")})
+        ' Closed by its close box instead of F1, the dialog keeps the staff number too.
+        Answer(Function(f) f.Name = "Frm担当者入力",
+               Sub(f)
+                   f.Controls.Find("txt担当者", True)(0).Text = "43"
+                   CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
+               End Sub)
+        RunProgram(Sub(dlg)
+                       Key(dlg, 13)
+                       dlg.Close()
+                   End Sub)
+        Assert.Equal("00043", SettingOf("Xml担当者"))
     End Sub
 
     <Fact>
@@ -100,7 +119,12 @@ Public Class DialogTests
                        Key(dlg, 5)
                        Assert.Equal("入力内容に誤りがあります。確認してください。", dlg.CntFP.mcntFPstrMsg)
                        dlg.txt店舗To.Text = "9"
+                       ' A base date that is no date.
+                       dlg.txt日付From.Text = "20261332"
                        dlg.txt仕入先From.Focus()
+                       Key(dlg, 5)
+                       Assert.Equal("入力内容に誤りがあります。確認してください。", dlg.CntFP.mcntFPstrMsg)
+                       dlg.txt日付From.Text = CStr(Today8)
                        AnswerMessage(seen)
                        Key(dlg, 5)
                        Assert.Equal("該当データがありません。", dlg.CntFP.mcntFPstrMsg)

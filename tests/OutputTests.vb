@@ -74,10 +74,25 @@ Public Class OutputTests
         Setting("Xml処理店舗", "1")
         RunProgram(Sub(dlg)
                        dlg.txt日付From.Text = "20261210"
+                       Assert.Equal({"1", "1", "False"}, {dlg.txt店舗From.Text, dlg.txt店舗To.Text, CStr(dlg.txt店舗From.Enabled)})
                        Dim lines() As String = Csv(dlg, Path.Combine(strDir, "c.csv"))
                        Assert.Equal({"100,東京商事,1"}, lines.Skip(2).Select(Function(l) String.Join(",", l.Split(","c).Take(3))))
                    End Sub)
+        ' The processing store holds with the store item unused, and a store item without To is one store.
+        Dim strDef As String = File.ReadAllText(DefFile, SJIS)
+        File.WriteAllText(DefFile, strDef.Replace("Dummy,店舗*: 　　　　,0001,", "Dummy,店舗*: 　　　　,0000,"), SJIS)
+        RunProgram(Sub(dlg)
+                       dlg.txt日付From.Text = "20261210"
+                       Assert.Equal({"100"}, Csv(dlg, Path.Combine(strDir, "d.csv")).Skip(2).Select(Function(l) l.Split(","c)(0)))
+                   End Sub)
         Setting("Xml処理店舗", "99999")
+        File.WriteAllText(DefFile, strDef.Replace("部署                  ,000000001,", "部署                  ,000000000,"), SJIS)
+        RunProgram(Sub(dlg)
+                       dlg.txt日付From.Text = "20261210"
+                       dlg.txt店舗From.Text = "1"
+                       Assert.Equal({"100"}, Csv(dlg, Path.Combine(strDir, "e.csv")).Skip(2).Select(Function(l) l.Split(","c)(0)))
+                   End Sub)
+        File.WriteAllText(DefFile, strDef, SJIS)
         File.WriteAllText(DefFile, File.ReadAllText(DefFile, SJIS).Replace("Dummy,仕入先*:     ,0001,", "Dummy,仕入先*:     ,0010,"), SJIS)
         Answer(Function(f) TypeOf f Is Frm仕入選択,
                Sub(f)

@@ -51,6 +51,11 @@ Public Class ReportTests
         RunProgram(Sub(dlg)
                        Key(dlg, 6)
                        Assert.Equal("印刷が終了しました。", dlg.CntFP.mcntFPstrMsg)
+                       ' A printer that is gone: the error is shown, and no end message.
+                       gstrPrinterNm = "MT2351-NoSuchPrinter"
+                       AnswerMessage()
+                       Key(dlg, 6)
+                       Assert.Equal("", dlg.CntFP.mcntFPstrMsg)
                    End Sub)
         Dim dteEnd As Date = Now.AddSeconds(60)
         While Directory.GetFiles(strDir, "*.pdf").Length = intBefore AndAlso Now < dteEnd
@@ -71,6 +76,11 @@ Public Class ReportTests
                        AnswerSave(Nothing)
                        Key(dlg, 7)
                        Assert.Equal("出力処理がキャンセルされました。", dlg.CntFP.mcntFPstrMsg)
+                       ' A folder where no file can be made: the error is shown, and no end message.
+                       AnswerSave("/proc/mt2351.PDF")
+                       AnswerMessage()
+                       Key(dlg, 7)
+                       Assert.Equal("", dlg.CntFP.mcntFPstrMsg)
                    End Sub)
         Assert.Equal({"仕入先店舗別仕入一覧表_MT2351.PDF"}, names)
         Dim bytes() As Byte = File.ReadAllBytes(strFile)

@@ -203,6 +203,13 @@ Public Class Frmプリント範囲
                 mtxtFrom(n).Text = fnc初期値(udt.mlngInitFrom, udt.mintKey)
                 mtxtTo(n).Text = fnc初期値(udt.mlngInitTo, udt.mintKey)
             End If
+            ' A processing store other than 99999 in the settings is fixed: the store boxes hold it and take no input.
+            If n = 1 AndAlso gobjCommDB IsNot Nothing AndAlso gobjCommDB.Xml初期設定 IsNot Nothing AndAlso Val(gobjCommDB.Xml初期設定.Xml処理店舗) <> 99999 Then
+                mtxtFrom(n).Text = CStr(Val(gobjCommDB.Xml初期設定.Xml処理店舗))
+                mtxtTo(n).Text = mtxtFrom(n).Text
+                mtxtFrom(n).Enabled = False
+                mtxtTo(n).Enabled = False
+            End If
             mtxtFrom(n).Location = New Point(x, y)
             mlbl範囲(n).Location = New Point(x + w + 4, y + 4)
             mtxtTo(n).Location = New Point(x + w + 24, y)
@@ -266,10 +273,13 @@ Public Class Frmプリント範囲
 #End Region
 
 #Region "入力チェック"
-    ''' <summary>Is the item right: digits in its shown boxes and From not over To? Item 16 is text.</summary>
+    ''' <summary>Is the item right: digits in its shown boxes, a date item's From a real date, From not over To? Item 16 is text.</summary>
     Private Function fnc項目Chk(ByVal n As Integer) As Boolean
         If n < 1 OrElse n > 28 OrElse Not mbln範囲(n) OrElse n = 16 Then Return True
         If Not mregNum.IsMatch(mtxtFrom(n).Text) Then Return False
+        ' A date item (key 1) holds a real date, yyyyMMdd.
+        Dim dte As Date
+        If gudt項目Data(n).mintKey = 1 AndAlso Not Date.TryParseExact(mtxtFrom(n).Text, "yyyyMMdd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dte) Then Return False
         If gudt項目Data(n).mintToTxtFlag <> 1 Then Return True
         Return mregNum.IsMatch(mtxtTo(n).Text) AndAlso CDec(mtxtFrom(n).Text) <= CDec(mtxtTo(n).Text)
     End Function
