@@ -7,7 +7,6 @@ Imports System.Xml.Serialization
 
 
 Imports MT2351.ModMT2351_Main
-Imports MT2351.mFrmMT2351
 
 ''' <summary>
 ''' This form is only a disabled host. Load reads settings and screen definitions, and Shown opens
@@ -1225,7 +1224,6 @@ Public Class mFrmMT2351
     '=========================================================================================
     Private Sub subＣＳＶ書出処理()
 
-        Dim strOutFileNm As String      'CSV書出ファイル名
         Dim intStatus As Integer        'CSV書き出しステータス
 
         '処理中メッセージを表示する
@@ -1255,7 +1253,6 @@ Public Class mFrmMT2351
         'CSV書出ファイル処理
         gobjCommDB.pfcCSV_Write_Main()
 
-        strOutFileNm = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
 
         '取得処理１(データの取得)
@@ -1329,7 +1326,6 @@ Public Class mFrmMT2351
     '=========================================================================================
     Private Function fncCSV_Write_Head() As Boolean
 
-        Dim strTitleData As String      'タイトル行用データ
         Dim strWork As String           '作業用データ
 
         '帳票キーＩＤ，帳票名称を書き込む
@@ -1575,11 +1571,6 @@ Exit_Err:
     '=========================================================================================
     Private Function FncCSV_Write(ByVal strData As String) As Boolean
 
-        Dim strWork As String
-        Dim bln As Boolean
-
-        Dim blnCSV_Write As Boolean = True
-
         '書込み処理
         If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strData) Then
             '出力完了
@@ -1593,7 +1584,7 @@ Exit_Err:
             Return False
         End If
 
-        Return blnCSV_Write
+        Return True
 
     End Function
 #End Region
@@ -1749,7 +1740,6 @@ Exit_Err:
     ''' </summary>
     Private Sub subMainDataTable_Set()
         Dim dtcPK(2) As DataColumn
-        Dim i As Integer
 
         With gdtbMain
             .Clear()
@@ -1819,7 +1809,6 @@ Exit_Err:
 
     Private Sub subSNAMEDataTable_Set()
         Dim dtcPK(0) As DataColumn
-        Dim i As Integer
 
         With gdtbSNAME
             .Clear()
@@ -2401,7 +2390,6 @@ chk_exit:
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
 
-        Dim strOutFileNm As String      'PDF書出ファイル名
         Dim intStatus As Integer        'PDF書き出しステータス
 
         'PDF書出情報を設定
@@ -2418,7 +2406,6 @@ chk_exit:
         'PDF書出ファイル処理
         gobjCommDB.pfcCSV_Write_Main()
 
-        strOutFileNm = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
 
         '取得処理１(データの取得)
@@ -2476,8 +2463,6 @@ chk_exit:
         Dim blnCheck As Boolean
         Dim strSort As String
         Dim strData_GET_Where As String
-        Dim dtbWork As DataTable
-        Dim dtvWork As DataView
         Dim dROW As DataRowView
 
         blnCheck = True
@@ -2745,7 +2730,6 @@ chk_exit:
     Private Function FncData_SET_比() As Boolean
         Dim blnCheck As Boolean
         Dim intI As Integer
-        Dim dtbWORK As DataTable
         Dim dtRow_Main As DataRow
 
         blnCheck = True
