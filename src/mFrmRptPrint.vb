@@ -18,7 +18,7 @@ Public Class mFrmRptPrint
 #Region "フィールド"
     ''' <summary>
     ''' Created in Load, not with the form: the report fixes gdtbMain's row count when it is
-    ''' constructed, and F creates this form before the data fetch.
+    ''' constructed, and the function-key handler creates this form before the data fetch.
     ''' </summary>
     Friend mrptOut As RptMT2351_Out
 #End Region

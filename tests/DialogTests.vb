@@ -2,7 +2,10 @@ Imports System.IO
 Imports System.Text
 Imports Xunit
 
-''' <summary>Jobs 1, 2, 7, 9, 10 and the dialog's input checks, through the program's own form.</summary>
+''' <summary>
+''' The start, the definition file, the staff number (F13), the settings (F17), F3 and F1, and the
+''' dialog's input checks, through the program's own form.
+''' </summary>
 Public Class DialogTests
     Private Shared ReadOnly SJIS As Encoding = Encoding.GetEncoding("Shift_JIS")
 

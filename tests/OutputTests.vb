@@ -3,8 +3,8 @@ Imports System.Text
 Imports Xunit
 
 ''' <summary>
-''' Jobs 3 to 6, 11 and 12: the fetch through the aggregation form, then preview, print, PDF and
-''' CSV, with base date 2026/12/10 (week from Sunday, closing day 20).
+''' The fetch through the aggregation form, with its store ranges, processing store and free lists,
+''' written as CSV (F8), with base date 2026/12/10 (week from Sunday, closing day 20).
 ''' </summary>
 Public Class OutputTests
     Private Shared ReadOnly SJIS As Encoding = Encoding.GetEncoding("Shift_JIS")

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Xunit
 
-''' <summary>Jobs 3 to 5 (F5 表示, F6 即印字, F7 ＰＤＦ) through the report window, and the footer's ratio rule.</summary>
+''' <summary>F5 表示, F6 即印字 and F7 ＰＤＦ through the report window, and the footer's ratio rule.</summary>
 Public Class ReportTests
 
     Private Shared Function Preview(ByVal dlg As Frmプリント範囲) As List(Of List(Of String))
