@@ -76,13 +76,13 @@ Namespace DataDynamics.ActiveReports
                 xml.Load(s)
             End Using
             Sections.Clear()
-            psbSetProps(Document, xml.DocumentElement)
+            subSetProps(Document, xml.DocumentElement)
             For Each xs As XmlElement In xml.DocumentElement.SelectNodes("Section")
                 Dim sec As Section = fncNew(xs.GetAttribute("Type"))
-                psbSetProps(sec, xs)
+                subSetProps(sec, xs)
                 For Each xc As XmlElement In xs.SelectNodes("*")
                     Dim c As ARControl = fncNew(xc.Name)
-                    psbSetProps(c, xc)
+                    subSetProps(c, xc)
                     sec.Controls.Add(c)
                 Next
                 Sections.Add(sec)
@@ -93,7 +93,7 @@ Namespace DataDynamics.ActiveReports
             Return Activator.CreateInstance(GetType(Section).Assembly.GetType(GetType(Section).Namespace & "." & strType, True))
         End Function
 
-        Private Shared Sub psbSetProps(ByVal obj As Object, ByVal el As XmlElement)
+        Private Shared Sub subSetProps(ByVal obj As Object, ByVal el As XmlElement)
             Dim inv = CultureInfo.InvariantCulture
             For Each a As XmlAttribute In el.Attributes
                 If a.Name = "Type" Then Continue For
@@ -151,20 +151,20 @@ Namespace DataDynamics.ActiveReports
                 Next
                 If r > 0 Then
                     For g = mlstGH.Count - 1 To intLv Step -1
-                        If g < lstGF.Count Then psbPlace(lstGF(g), r - 1, g + 1)
+                        If g < lstGF.Count Then subPlace(lstGF(g), r - 1, g + 1)
                     Next
                 End If
                 For g = intLv To mlstGH.Count - 1
                     mintStart(g) = r
-                    If mlstGH(g).NewPage = NewPage.Before AndAlso mpgCur IsNot Nothing AndAlso mpgCur.mblnBody Then psbNewPage(r, g)
-                    psbPlace(mlstGH(g), r, g)
+                    If mlstGH(g).NewPage = NewPage.Before AndAlso mpgCur IsNot Nothing AndAlso mpgCur.mblnBody Then subNewPage(r, g)
+                    subPlace(mlstGH(g), r, g)
                 Next
-                If det IsNot Nothing Then psbPlace(det, r, mlstGH.Count)
+                If det IsNot Nothing Then subPlace(det, r, mlstGH.Count)
             Next
             For g = Math.Min(mlstGH.Count, lstGF.Count) - 1 To 0 Step -1
-                If mlstRows.Count > 0 Then psbPlace(lstGF(g), mlstRows.Count - 1, g + 1)
+                If mlstRows.Count > 0 Then subPlace(lstGF(g), mlstRows.Count - 1, g + 1)
             Next
-            If mpgCur Is Nothing Then psbNewPage(-1, 0)
+            If mpgCur Is Nothing Then subNewPage(-1, 0)
 
             'ページヘッダー／フッター（ページ数が決まってから）
             Dim intCnt = Document.Pages.Count
@@ -172,10 +172,10 @@ Namespace DataDynamics.ActiveReports
                 Dim pg = Document.Pages(p)
                 For Each sec As Section In New Section() {ph, pf}
                     If sec Is Nothing Then Continue For
-                    psbBind(sec, pg.mintRow, p + 1, intCnt)
-                    sec.psbFormat()
+                    subBind(sec, pg.mintRow, p + 1, intCnt)
+                    sec.subFormat()
                     If sec.Visible Then
-                        pg.psbAdd(sec, Document.Margin, If(sec Is ph, Document.Margin, msngBottom), fncWidth, sec Is ph)
+                        pg.subAdd(sec, Document.Margin, If(sec Is ph, Document.Margin, msngBottom), fncWidth, sec Is ph)
                     End If
                 Next
             Next
@@ -191,27 +191,27 @@ Namespace DataDynamics.ActiveReports
         ''' Binds and formats a body section, then puts it on the page, starting a new page when it
         ''' does not fit. intRepeat: the number of outer group headers that repeat on that new page.
         ''' </summary>
-        Private Sub psbPlace(ByVal sec As Section, ByVal intRow As Integer, ByVal intRepeat As Integer, Optional ByVal blnCheck As Boolean = True)
-            psbBind(sec, intRow, 0, 0)
-            sec.psbFormat()
+        Private Sub subPlace(ByVal sec As Section, ByVal intRow As Integer, ByVal intRepeat As Integer, Optional ByVal blnCheck As Boolean = True)
+            subBind(sec, intRow, 0, 0)
+            sec.subFormat()
             If Not sec.Visible Then
                 sec.mlstBookmarks.Clear()
                 Exit Sub
             End If
             If mpgCur Is Nothing OrElse (blnCheck AndAlso mpgCur.mblnBody AndAlso msngY + sec.Height > msngBottom) Then
-                psbNewPage(intRow, intRepeat)
+                subNewPage(intRow, intRepeat)
             End If
-            mpgCur.psbAdd(sec, Document.Margin, msngY, fncWidth, False)
+            mpgCur.subAdd(sec, Document.Margin, msngY, fncWidth, False)
             mpgCur.mblnBody = True
             msngY += sec.Height
         End Sub
 
-        Private Sub psbNewPage(ByVal intRow As Integer, ByVal intRepeat As Integer)
+        Private Sub subNewPage(ByVal intRow As Integer, ByVal intRepeat As Integer)
             mpgCur = New Page(Document.PageWidth, Document.PageHeight) With {.mintRow = intRow}
             Document.Pages.Add(mpgCur)
             msngY = msngTop
             For g = 0 To Math.Min(intRepeat, mlstGH.Count) - 1
-                If mlstGH(g).RepeatStyle = RepeatStyle.OnPage Then psbPlace(mlstGH(g), intRow, 0, False)
+                If mlstGH(g).RepeatStyle = RepeatStyle.OnPage Then subPlace(mlstGH(g), intRow, 0, False)
             Next
         End Sub
 
@@ -220,7 +220,7 @@ Namespace DataDynamics.ActiveReports
         ''' SubTotal boxes the sums over their group up to that row, the PageCount boxes the page
         ''' number (SummaryRunning All) or the page count.
         ''' </summary>
-        Private Sub psbBind(ByVal sec As Section, ByVal intRow As Integer, ByVal intPage As Integer, ByVal intPageCnt As Integer)
+        Private Sub subBind(ByVal sec As Section, ByVal intRow As Integer, ByVal intPage As Integer, ByVal intPageCnt As Integer)
             Dim dic = If(intRow >= 0 AndAlso intRow < mlstRows.Count, mlstRows(intRow), fncRow())
             For Each c In sec.Controls.OfType(Of ARTextControl)
                 Dim tb = TryCast(c, TextBox)

@@ -46,7 +46,7 @@ Namespace DataDynamics.ActiveReports
             End Get
         End Property
 
-        Friend Sub psbAdd(ByVal sec As Section, ByVal x As Single, ByVal y As Single, ByVal w As Single, ByVal blnFirst As Boolean)
+        Friend Sub subAdd(ByVal sec As Section, ByVal x As Single, ByVal y As Single, ByVal w As Single, ByVal blnFirst As Boolean)
             Dim lst As New List(Of DrawItem)
             If sec.BackColor.A > 0 Then lst.Add(New DrawItem With {.mintKind = 0, .mrct = New RectangleF(x, y, w, sec.Height), .mcol = sec.BackColor})
             For Each c In sec.Controls

@@ -47,7 +47,7 @@ Namespace DataDynamics.ActiveReports
 
         Public Event Format(ByVal sender As Object, ByVal e As EventArgs)
 
-        Friend Sub psbFormat()
+        Friend Sub subFormat()
             RaiseEvent Format(Me, EventArgs.Empty)
         End Sub
     End Class

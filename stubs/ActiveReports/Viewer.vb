@@ -33,7 +33,7 @@ Namespace DataDynamics.ActiveReports
             Set(ByVal value As SectionDocument)
                 mdoc = value
                 mintPage = 0
-                psbShow()
+                subShow()
             End Set
         End Property
 
@@ -45,11 +45,11 @@ Namespace DataDynamics.ActiveReports
             Set(ByVal value As Integer)
                 If mdoc Is Nothing OrElse mdoc.Pages.Count = 0 Then Exit Property
                 mintPage = Math.Max(0, Math.Min(mdoc.Pages.Count - 1, value))
-                psbShow()
+                subShow()
             End Set
         End Property
 
-        Private Sub psbShow()
+        Private Sub subShow()
             Dim img = picPage.Image
             picPage.Image = Nothing
             If img IsNot Nothing Then img.Dispose()

@@ -16,13 +16,6 @@ Namespace System.Data.OracleClient
         Private mcnn As SqliteConnection
         Public Property ConnectionString As String = ""
 
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal strConnection As String)
-            ConnectionString = strConnection
-        End Sub
-
         Public ReadOnly Property State As ConnectionState
             Get
                 If mcnn Is Nothing Then Return ConnectionState.Closed
@@ -88,9 +81,6 @@ Namespace System.Data.OracleClient
         Public Property ParameterName As String
         Public Property Value As Object
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal strName As String, ByVal objValue As Object)
             ParameterName = strName
             Value = objValue
@@ -104,10 +94,6 @@ Namespace System.Data.OracleClient
             MyBase.Add(prm)
             Return prm
         End Function
-
-        Public Function AddWithValue(ByVal strName As String, ByVal objValue As Object) As OracleParameter
-            Return Add(New OracleParameter(strName, objValue))
-        End Function
     End Class
 
     Public Class OracleCommand
@@ -116,9 +102,6 @@ Namespace System.Data.OracleClient
         Public Property CommandText As String = ""
         Public Property Connection As OracleConnection
         Public ReadOnly Property Parameters As New OracleParameterCollection
-
-        Public Sub New()
-        End Sub
 
         Public Sub New(ByVal strSQL As String, ByVal cnn As OracleConnection)
             CommandText = strSQL
