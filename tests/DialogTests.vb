@@ -70,11 +70,13 @@ Public Class DialogTests
     Public Sub F13_ChangesTheStaff_F1_SavesStaffLevelAndLastCsvFolder()
         Fresh()
         Setting("Xml担当Level", "7")
-        Answer(Function(f) f.Name = "Frm担当者入力",
-               Sub(f)
-                   f.Controls.Find("txt担当者", True)(0).Text = "42"
-                   CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
-               End Sub)
+        Dim answerStaff As Action(Of String) =
+            Sub(strNo) Answer(Function(f) f.Name = "Frm担当者入力",
+                              Sub(f)
+                                  f.Controls.Find("txt担当者", True)(0).Text = strNo
+                                  CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                              End Sub)
+        answerStaff("42")
         RunProgram(Sub(dlg)
                        Key(dlg, 13)
                        Assert.Equal("00042", dlg.CntHP.mcntHP_NAME(8))
@@ -82,11 +84,7 @@ Public Class DialogTests
                    End Sub)
         Assert.Equal({"00042", "7", "/tmp/last"}, {SettingOf("Xml担当者"), SettingOf("Xml担当Level"), SettingOf("XmlCSV_WRITE_PATHLast")})
         ' Closed by its close box instead of F1, the dialog keeps the staff number too.
-        Answer(Function(f) f.Name = "Frm担当者入力",
-               Sub(f)
-                   f.Controls.Find("txt担当者", True)(0).Text = "43"
-                   CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
-               End Sub)
+        answerStaff("43")
         RunProgram(Sub(dlg)
                        Key(dlg, 13)
                        dlg.Close()
